@@ -21,7 +21,7 @@ Public Class FormTests
 
     <Fact>
     Sub ChoosingALevelLoadsItAndClearsBothBoxes()
-        Using game = Open(9)
+        Using game = Open(25)
             game.TextBox1.Text = "drive"
             game.TextBox2.Text = "steps = 1"
             ChooseLevel(game, 2)
@@ -29,6 +29,11 @@ Public Class FormTests
             Assert.Equal("", game.TextBox1.Text)
             Assert.Equal("", game.TextBox2.Text)
             Assert.False(game.TextBox2.Visible)
+            ' Every level file opens.
+            For level = 1 To 25
+                ChooseLevel(game, level)
+                Assert.Matches("^Level " & level & ": \w", game.Label1.Text)
+            Next
         End Using
     End Sub
 
