@@ -125,11 +125,9 @@ Public Class ScriptControl
             Dim firstError As Diagnostic = compilation.Emit(image).Diagnostics.FirstOrDefault(Function(d) d.Severity = DiagnosticSeverity.Error)
             If firstError Is Nothing Then
                 Return Assembly.Load(image.ToArray()).GetType("Script")
-            ElseIf firstError.Id = "BC30057" Or firstError.Id = "BC30455" Then
-                ' Too many arguments, or one left out.
-                Fail("Wrong number of arguments or invalid property assignment")
             End If
-            Fail(firstError.GetMessage())
+            ' BC30057 and BC30455: too many arguments, or one left out.
+            Fail(If(firstError.Id = "BC30057" Or firstError.Id = "BC30455", "Wrong number of arguments or invalid property assignment", firstError.GetMessage()))
             Return Nothing
         End Using
     End Function
