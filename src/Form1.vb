@@ -86,6 +86,7 @@ Public Class Form1
 
     Private Sub LoadLevel()
         'This function will load a level and set the level file name, goalpoints, and loadpoints
+        Timer1.Enabled = False
         goalPoints.Clear()
         loadPoint.Clear()
         botReached = True
@@ -444,6 +445,7 @@ Public Class Form1
 
         Next
 
+        drawWalls.Dispose()
     End Sub
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles btnFor.Click

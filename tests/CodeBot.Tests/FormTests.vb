@@ -24,7 +24,11 @@ Public Class FormTests
         Using game = Open(25)
             game.TextBox1.Text = "drive"
             game.TextBox2.Text = "steps = 1"
+            ' A level chosen while the bot moves stops the run.
+            Click(game.Button1)
+            Assert.True(game.Timer1.Enabled)
             ChooseLevel(game, 2)
+            Assert.False(game.Timer1.Enabled)
             Assert.StartsWith("Level 2: Take a Turn", game.Label1.Text)
             Assert.Equal("", game.TextBox1.Text)
             Assert.Equal("", game.TextBox2.Text)
