@@ -403,14 +403,13 @@ Public Class Form1
 
         'Draw goals
         For Each goalPoint In goalPoints
-            ' Despite the names, y receives the column and x the row here. Key 31 gives 31 Mod 14
-            ' = 3 for the column and Floor(31 / 14) = 2 for the row.
-            Dim y As Integer = goalPoint Mod 14
-            Dim x As Double = Math.Floor(goalPoint / 14)
+            ' Key 31 gives 31 Mod 14 = 3 for the column and Floor(31 / 14) = 2 for the row.
+            Dim column As Integer = goalPoint Mod 14
+            Dim row As Double = Math.Floor(goalPoint / 14)
             ' The goal is inset 7 pixels and is 9 pixels wide, so it sits centred under the
             ' 15-pixel bot square (inset 4). Goals are painted before bots, so a bot on a goal
             ' hides it.
-            e.Graphics.FillRectangle(Brushes.Black, New Rectangle(y * (botWidth + botMargin) + hShift + 7, (11 - x) * (botWidth + botMargin) + vShift + 7, botWidth - 6, botWidth - 6))
+            e.Graphics.FillRectangle(Brushes.Black, New Rectangle(column * (botWidth + botMargin) + hShift + 7, (11 - row) * (botWidth + botMargin) + vShift + 7, botWidth - 6, botWidth - 6))
         Next
 
         e.Graphics.FillRectangle(Brushes.Black, New Rectangle())
