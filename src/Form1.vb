@@ -447,7 +447,7 @@ Public Class Form1
         drawWalls.Dispose()
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles btnFor.Click
+    Private Sub btnFor_Click(sender As Object, e As EventArgs) Handles btnFor.Click
         'Add for loop code
         Dim selectedTextBox As TextBox
 
@@ -478,7 +478,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles btnWhile.Click
+    Private Sub btnWhile_Click(sender As Object, e As EventArgs) Handles btnWhile.Click
         'Add while loop code
         Dim selectedTextBox As TextBox
 
@@ -504,7 +504,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles btnIf.Click
+    Private Sub btnIf_Click(sender As Object, e As EventArgs) Handles btnIf.Click
         'Add if statement code
         Dim selectedTextBox As TextBox
 
@@ -531,7 +531,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles btnDrive.Click
+    Private Sub btnDrive_Click(sender As Object, e As EventArgs) Handles btnDrive.Click
         'Add drive code
         Dim selectedTextBox As TextBox
 
@@ -554,7 +554,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles btnElse.Click
+    Private Sub btnElse_Click(sender As Object, e As EventArgs) Handles btnElse.Click
         'Add if-else code
         Dim selectedTextBox As TextBox
 
@@ -583,7 +583,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button8_Click(sender As Object, e As EventArgs) Handles btnElseIf.Click
+    Private Sub btnElseIf_Click(sender As Object, e As EventArgs) Handles btnElseIf.Click
         'Add if-elseif-else code
         Dim selectedTextBox As TextBox
 
@@ -614,7 +614,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles btnTurn.Click
+    Private Sub btnTurn_Click(sender As Object, e As EventArgs) Handles btnTurn.Click
         'Add turn code
         Dim selectedTextBox As TextBox
 
@@ -637,7 +637,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button9_Click(sender As Object, e As EventArgs) Handles btnVar.Click
+    Private Sub btnVar_Click(sender As Object, e As EventArgs) Handles btnVar.Click
         'Add variable code
         Dim selectedTextBox As TextBox
 
@@ -660,7 +660,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button10_Click_1(sender As Object, e As EventArgs) Handles btnFeelwall.Click
+    Private Sub btnFeelwall_Click(sender As Object, e As EventArgs) Handles btnFeelwall.Click
         'Add feel code
         Dim selectedTextBox As TextBox
 
