@@ -2,7 +2,7 @@ Imports System.IO
 
 Public Class Form1
     Dim sc As New MSScriptControl.ScriptControl
-    Dim s As String
+    Dim preamble As String
 
     'Instructions for the CodeBot will all be stored in here, to be processed in timer1
     Dim allInstructions As New List(Of String)
@@ -255,7 +255,7 @@ Public Class Form1
 
     Private Sub LoadText()
 
-        s = "x_value_s = 1" & Environment.NewLine &
+        preamble = "x_value_s = 1" & Environment.NewLine &
             "y_value_s = 1" & Environment.NewLine &
             "direction_value_s = " & Chr(34) & "N" & Chr(34) & Environment.NewLine &
             "instructionArray = " & Chr(34) & Chr(34) & Environment.NewLine &
@@ -265,14 +265,14 @@ Public Class Form1
             "B = 2" & Environment.NewLine &
             "Dim wallArray(13, 11)" & Environment.NewLine & Environment.NewLine
 
-        s += "Public Function getInstructions()" & Environment.NewLine &
+        preamble += "Public Function getInstructions()" & Environment.NewLine &
             "getInstructions = instructionArray" & Environment.NewLine &
             "End Function" & Environment.NewLine & Environment.NewLine
 
         ' Every move appends its compass letter, and a blocked move appends "I", to the string the
         ' host animates. Once the string passes 2000 characters, further drive calls record
         ' nothing, which bounds the animation for scripts that loop many times.
-        s += "Public Sub drive()" & Environment.NewLine &
+        preamble += "Public Sub drive()" & Environment.NewLine &
                 "isFacing = facingWall()" & Environment.NewLine &
                 "If Len(instructionArray) <= 2000 and isFacing = false Then" & Environment.NewLine &
                     "If direction_value_s = " & Chr(34) & "N" & Chr(34) & " Then" & Environment.NewLine &
@@ -294,7 +294,7 @@ Public Class Form1
         ' feel turns to the asked side, tests, then turns back, so the facing direction is
         ' unchanged afterwards. turn appends nothing to instructionArray, so feel never adds an
         ' animation step. F (0) matches no branch and tests straight ahead.
-        s += "Public Function feel(dir)" & Environment.NewLine &
+        preamble += "Public Function feel(dir)" & Environment.NewLine &
                 "If dir = L Then" & Environment.NewLine &
                     "turn(L)" & Environment.NewLine &
                 "ElseIf dir = R Then" & Environment.NewLine &
@@ -318,7 +318,7 @@ Public Class Form1
         ' Each cell stores only its own top edge (1), right edge (2) or both (3). Facing south
         ' therefore reads the top edge of the cell below, and facing west reads the right edge of
         ' the cell to the left.
-        s += "Public Function facingWall()" & Environment.NewLine &
+        preamble += "Public Function facingWall()" & Environment.NewLine &
             "If direction_value_s = " & Chr(34) & "N" & Chr(34) & " Then" & Environment.NewLine &
             "If wallArray(x_value_s, y_value_s) = 1 or wallArray(x_value_s, y_value_s) = 3 Then" & Environment.NewLine &
                 "facingWall = true" & Environment.NewLine &
@@ -346,7 +346,7 @@ Public Class Form1
             "End If" & Environment.NewLine &
             "End Function" & Environment.NewLine & Environment.NewLine
 
-        s += "Public Sub turn(dir)" & Environment.NewLine &
+        preamble += "Public Sub turn(dir)" & Environment.NewLine &
             "If (direction_value_s = " & Chr(34) & "N" & Chr(34) & " And dir = R) Or (direction_value_s = " & Chr(34) & "S" & Chr(34) & " And dir = L) Or (direction_value_s = " & Chr(34) & "W" & Chr(34) & " And dir = B) Then" & Environment.NewLine &
                 "direction_value_s = " & Chr(34) & "E" & Chr(34) & Environment.NewLine &
             "ElseIf (direction_value_s = " & Chr(34) & "S" & Chr(34) & " And dir = R) Or (direction_value_s = " & Chr(34) & "N" & Chr(34) & " And dir = L) Or (direction_value_s = " & Chr(34) & "E" & Chr(34) & " And dir = B) Then" & Environment.NewLine &
@@ -360,7 +360,7 @@ Public Class Form1
 
         ' Called before mainCodeSegment for every bot: it puts the script's position on that bot's
         ' start cell and copies the 14 by 12 wall grid.
-        s += "Public Sub LoadWalls(allWalls, x, y)" & Environment.NewLine &
+        preamble += "Public Sub LoadWalls(allWalls, x, y)" & Environment.NewLine &
             "x_value_s = x" & Environment.NewLine &
             "y_value_s = y" & Environment.NewLine &
             "For i = 0 to 13" & Environment.NewLine &
@@ -721,7 +721,7 @@ Public Class Form1
                 ' The main box is wrapped as the body of mainCodeSegment. The second box is
                 ' appended after End Sub, so the Subs and Functions written there sit at module
                 ' level and can be called from the main code.
-                Dim finalCode As String = s & Environment.NewLine &
+                Dim finalCode As String = preamble & Environment.NewLine &
                     "Public Sub mainCodeSegment()" & Environment.NewLine &
                     TextBox1.Text & Environment.NewLine &
                     "End Sub" & Environment.NewLine
