@@ -51,7 +51,7 @@ Public Class Form1
     Private maxFunctions As Integer
 
     'Another way to make additional buttons better
-    Private textControl As Boolean = True
+    Private mainBoxLastFocused As Boolean = True
 
     Private botBrush As New List(Of Brush)
 
@@ -451,9 +451,9 @@ Public Class Form1
         'Add for loop code
         Dim selectedTextBox As TextBox
 
-        ' textControl records which box last had focus. The helper buttons take focus when
+        ' mainBoxLastFocused records which box last had focus. The helper buttons take focus when
         ' clicked, so the box cannot be read from the focus at that moment.
-        If textControl = False Then
+        If mainBoxLastFocused = False Then
             selectedTextBox = TextBox2
         Else
             selectedTextBox = TextBox1
@@ -482,7 +482,7 @@ Public Class Form1
         'Add while loop code
         Dim selectedTextBox As TextBox
 
-        If textControl = False Then
+        If mainBoxLastFocused = False Then
             selectedTextBox = TextBox2
         Else
             selectedTextBox = TextBox1
@@ -508,7 +508,7 @@ Public Class Form1
         'Add if statement code
         Dim selectedTextBox As TextBox
 
-        If textControl = False Then
+        If mainBoxLastFocused = False Then
             selectedTextBox = TextBox2
         Else
             selectedTextBox = TextBox1
@@ -535,7 +535,7 @@ Public Class Form1
         'Add drive code
         Dim selectedTextBox As TextBox
 
-        If textControl = False Then
+        If mainBoxLastFocused = False Then
             selectedTextBox = TextBox2
         Else
             selectedTextBox = TextBox1
@@ -558,7 +558,7 @@ Public Class Form1
         'Add if-else code
         Dim selectedTextBox As TextBox
 
-        If textControl = False Then
+        If mainBoxLastFocused = False Then
             selectedTextBox = TextBox2
         Else
             selectedTextBox = TextBox1
@@ -587,7 +587,7 @@ Public Class Form1
         'Add if-elseif-else code
         Dim selectedTextBox As TextBox
 
-        If textControl = False Then
+        If mainBoxLastFocused = False Then
             selectedTextBox = TextBox2
         Else
             selectedTextBox = TextBox1
@@ -618,7 +618,7 @@ Public Class Form1
         'Add turn code
         Dim selectedTextBox As TextBox
 
-        If textControl = False Then
+        If mainBoxLastFocused = False Then
             selectedTextBox = TextBox2
         Else
             selectedTextBox = TextBox1
@@ -641,7 +641,7 @@ Public Class Form1
         'Add variable code
         Dim selectedTextBox As TextBox
 
-        If textControl = False Then
+        If mainBoxLastFocused = False Then
             selectedTextBox = TextBox2
         Else
             selectedTextBox = TextBox1
@@ -664,7 +664,7 @@ Public Class Form1
         'Add feel code
         Dim selectedTextBox As TextBox
 
-        If textControl = False Then
+        If mainBoxLastFocused = False Then
             selectedTextBox = TextBox2
         Else
             selectedTextBox = TextBox1
@@ -692,11 +692,11 @@ Public Class Form1
     End Sub
 
     Private Sub TextBox1_GotFocus(sender As Object, e As EventArgs) Handles TextBox1.GotFocus
-        textControl = True
+        mainBoxLastFocused = True
     End Sub
 
     Private Sub TextBox2_GotFocus(sender As Object, e As EventArgs) Handles TextBox2.GotFocus
-        textControl = False
+        mainBoxLastFocused = False
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
