@@ -74,7 +74,7 @@ Public Class Form1
             ' is flipped so that row 0 is drawn at the bottom. Column 1, row 1 gives X = 22 * 1 -
             ' 12 + 4 = 14 and Y = 22 * 10 + 10 + 4 = 234.
             activeBotPoint.Add(New Point(((botWidth + botMargin) * loadPoint(cube).X) + hShift + 4, ((botWidth + botMargin) * (11 - loadPoint(cube).Y)) + vShift + 4))
-            botCoordinate.Add(New Point(loadPoint(cube).X, loadPoint(cube).Y))
+            botCoordinate.Add(loadPoint(cube))
         Next
 
         ' Setting Maximum from the saved progress and then Value to it opens the highest unlocked
@@ -783,8 +783,7 @@ Public Class Form1
                 ' length, which matters because the end of a run is judged from bot 0 alone.
                 For bot = 0 To allInstructions.Count - 1
                     gap = longest - allInstructions(bot).Length
-                    Dim addString As String = New String("F"c, gap)
-                    allInstructions(bot) += addString
+                    allInstructions(bot) += New String("F"c, gap)
                 Next
 
                 Timer1.Enabled = True
